@@ -298,7 +298,7 @@ Module mRegistry
         End If
 
         '########################## Inform user
-        Msg()
+        Msg(Nothing)
     End Sub
 
 
