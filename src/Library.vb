@@ -14,6 +14,7 @@ Module Library
         Friend Shared Function KernelIoControl(ByVal dwIoControlCode As UInteger, ByVal lpInBuf As IntPtr, ByVal nInBufSize As Integer, ByVal lpOutBuf As Byte(), ByVal nOutBufSize As Integer, ByRef lpBytesReturned As Integer) As Boolean
         End Function
 
+        <DllImport("coredll.dll")> _
         Friend Shared Sub free(ByVal ptr As IntPtr)
         End Sub
     End Class
@@ -24,6 +25,7 @@ Module Library
         Friend Shared Function DllRegisterServer() As Integer
         End Function
 
+        <DllImport("\Windows\IEActiveX.dll")> _
         Friend Shared Function DllUnregisterServer() As Integer
 
         End Function
@@ -34,6 +36,7 @@ Module Library
         Friend Shared Function DllRegisterServer() As Integer
         End Function
 
+        <DllImport("\Windows\Macromedia\flash.dll")> _
         Friend Shared Function DllUnregisterServer() As Integer
 
         End Function

@@ -1,0 +1,57 @@
+Public Class DllTests
+    Inherits PhoneTest
+
+    Private Const FlashDll As String = "\Windows\Macromedia\flash.dll"
+    Private Const IEActiveXDll As String = "\Windows\IEActiveX.dll"
+
+    Private Function StartWithLibraries() As fixOperaFlash.mForm
+        PutFile(FlashDll, "")
+        PutFile(IEActiveXDll, "")
+        Dim f = StartForm()
+        f.miMimicDeployment.PerformClick()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub RegisterShowsEachLibraryInTurn()
+        Dim f = StartWithLibraries()
+        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf(FlashDll)
+        f.btnRegDLL.PerformClick()
+        Assert.Equal(FlashDll, f.lblCurrDLL.Text)
+        Assert.Equal("7.0.70.0", f.lblDLLVersion.Text)
+
+        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf(IEActiveXDll)
+        f.btnRegDLL.PerformClick()
+        Assert.Equal(IEActiveXDll, f.lblCurrDLL.Text)
+        Assert.Equal("unknown", f.lblDLLVersion.Text)
+        Assert.False(f.btnRegDLL.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub UnregisterEmptiesTheLibraryAndResetsTheCombo()
+        Dim f = StartWithLibraries()
+        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf(FlashDll)
+        f.btnRegDLL.PerformClick()
+        f.btnUnRegDLL.PerformClick()
+        Assert.Equal("", f.lblCurrDLL.Text)
+        Assert.Equal(0, f.currDLL.SelectedIndex)
+        Assert.Null(Registry.ClassesRoot.OpenSubKey("CLSID\{D27CDB6E-AE6D-11cf-96B8-444553540000}"))
+    End Sub
+
+    <Fact>
+    Public Sub SoftResetAnsweredYesReachesThePhone()
+        Dim f = StartForm()
+        Dim output As New StringWriter()
+        Dim stdout = Console.Out
+        Console.SetOut(output)
+        Try
+            Answer("Yes")
+            f.miReset.PerformClick()
+        Finally
+            Console.SetOut(stdout)
+        End Try
+        Assert.Equal(0, Unanswered)
+        Assert.Contains("soft reset", output.ToString())
+    End Sub
+
+End Class
