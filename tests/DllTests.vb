@@ -41,17 +41,9 @@ Public Class DllTests
     <Fact>
     Public Sub SoftResetAnsweredYesReachesThePhone()
         Dim f = StartForm()
-        Dim output As New StringWriter()
-        Dim stdout = Console.Out
-        Console.SetOut(output)
-        Try
-            Answer("Yes")
-            f.miReset.PerformClick()
-        Finally
-            Console.SetOut(stdout)
-        End Try
+        Answer("Yes")
+        Assert.Contains("soft reset", OutputOf(AddressOf f.miReset.PerformClick))
         Assert.Equal(0, Unanswered)
-        Assert.Contains("soft reset", output.ToString())
     End Sub
 
 End Class

@@ -61,12 +61,30 @@ Public MustInherit Class PhoneTest
         PutFile("\Windows\Opera9\axobjects.ini", "[Shockwave Flash]" & vbCrLf)
     End Sub
 
+    ''' <summary>The program's data file, as shipped, on the phone.</summary>
+    Protected Shared Sub PutDataFile()
+        PutFile("\Windows\fixOperaFlash.ini", File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "fixOperaFlash.ini")))
+    End Sub
+
     ''' <summary>Opens the program's default form as the program does, through My.Forms.</summary>
     Protected Function StartForm() As fixOperaFlash.mForm
         Dim f As fixOperaFlash.mForm = fixOperaFlash.My.MyProject.Forms.mForm
         f.Show()
         Application.DoEvents()
         Return f
+    End Function
+
+    ''' <summary>What the action printed on standard output (the stand-in prints "soft reset").</summary>
+    Protected Shared Function OutputOf(ByVal action As Action) As String
+        Dim output As New StringWriter()
+        Dim stdout As TextWriter = Console.Out
+        Console.SetOut(output)
+        Try
+            action()
+        Finally
+            Console.SetOut(stdout)
+        End Try
+        Return output.ToString()
     End Function
 
     ''' <summary>Queues the buttons that the next modal dialogs are answered with.</summary>

@@ -2,7 +2,7 @@
  * Stand-in for the phone's native libraries coredll.dll, aygshell.dll, \Windows\Macromedia\flash.dll
  * and \Windows\IEActiveX.dll. One file built four times (libcoredll.so, libaygshell.so, libflash.so,
  * libIEActiveX.so); each build passes LIBRARY and, for the ActiveX ones, DEVICE_PATH. Every export
- * hands over to the Visual Basic stand-in (Phone.dll, beside this library) inside the program's own
+ * hands over to the Visual Basic stand-in (Phone.exe, beside this library) inside the program's own
  * process through Mono's embedding API, so its registry writes share the program's registry cache.
  */
 #define _GNU_SOURCE
@@ -25,7 +25,6 @@ MonoString *mono_string_new(MonoDomain *domain, const char *text);
 void *mono_object_unbox(MonoObject *obj);
 uint16_t *mono_string_chars(MonoString *s);
 int mono_string_length(MonoString *s);
-char *mono_string_to_utf8(MonoString *s);
 
 /* Calls the shared method Phone.Device.<name> of the VB stand-in in the current domain. */
 static MonoObject *call(const char *name, void **args, int nargs)
@@ -38,7 +37,7 @@ static MonoObject *call(const char *name, void **args, int nargs)
     mono_thread_attach(domain);
     dladdr((void *)call, &info);
     snprintf(path, sizeof path, "%s", info.dli_fname);
-    strcpy(strrchr(path, '/') + 1, "Phone.dll");
+    strcpy(strrchr(path, '/') + 1, "Phone.exe");
     MonoAssembly *assembly = mono_domain_assembly_open(domain, path);
     if (!assembly) {
         fprintf(stderr, "device stand-in: cannot open %s\n", path);
@@ -73,6 +72,25 @@ void free(void *ptr)
     if (!libc_free)
         libc_free = (void (*)(void *))dlsym(RTLD_NEXT, "free");
     libc_free(ptr);
+}
+
+#elif defined(LIBRARY_aygshell)
+
+/* Applies a wap-provisioningdoc; the processed document comes back as malloc'd UTF-16. */
+uint32_t DMProcessConfigXML(const char *xmlIn, uint32_t flag, uint16_t **xmlOut)
+{
+    MonoString *out = NULL;
+    void *args[] = { mono_string_new(mono_domain_get(), xmlIn), &out };
+    MonoObject *hr = call("DMProcessConfigXML", args, 2);
+
+    *xmlOut = NULL;
+    if (out) {
+        int length = mono_string_length(out);
+        *xmlOut = malloc((length + 1) * sizeof(uint16_t));
+        memcpy(*xmlOut, mono_string_chars(out), length * sizeof(uint16_t));
+        (*xmlOut)[length] = 0;
+    }
+    return hr ? *(uint32_t *)mono_object_unbox(hr) : 0x80004005;
 }
 
 #elif defined(LIBRARY_flash) || defined(LIBRARY_IEActiveX)
