@@ -23,6 +23,7 @@ Public Class PackageTests
     <Fact>
     Public Sub UninstallRemovesPackageAndLibraries()
         Dim f = StartDeployed()
+        Assert.True(File.Exists(FlashDll))
         Answer("Yes")
         f.miUninstall.PerformClick()
         Assert.Equal("not installed", fixOperaFlash.mRegistry.GetPackageVersion())
