@@ -1143,7 +1143,7 @@ Module mTools
         Dim currINI As String = CombinePath(mForm.OperaRoot.Text, _ini_opera)
         ' FlushDirectory is called mid-patch, so this reads opera.ini as already patched. When the
         ' key is absent, the cache folder under the Opera root is used.
-        Dim currDRC As String = GetINIValue("User Prefs", "Cache Directory4", currINI)
+        Dim currDRC As String = GetINIValue("[User Prefs]", "Cache Directory4", currINI)
 
         ' Getting the opera's cache directory
         If currDRC Is Nothing Then

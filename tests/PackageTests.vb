@@ -75,14 +75,9 @@ Public Class PackageTests
     Public Sub FixWithUAProfDeviceWritesItsUrlAndThePlugin()
         PutOpera9()
         PutDataFile()
-        PutFile(FlashDll, "")
-        Dim f = StartForm()
-        f.miMimicDeployment.PerformClick()
-        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf(FlashDll)
-        f.btnRegDLL.PerformClick()
+        Dim f = StartFixTab()
         f.UAProfDevice.SelectedIndex = f.UAProfDevice.Items.IndexOf("HTC Touch HD")
         f.UALanguage.Text = "De"
-        f.tabCtrl.SelectedIndex = 1
 
         Answer("Yes", "Cancel")
         f.btnFix.PerformClick()

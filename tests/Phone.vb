@@ -1,6 +1,6 @@
 ''' <summary>
-''' Test helper: puts the stand-in phone back to a clean state around each test, opens the
-''' program's own default form, and answers its modal dialogs.
+''' Test helper: gives each test a clean stand-in phone and puts back the one it found, opens
+''' the program's own default form, and answers its modal dialogs.
 ''' </summary>
 Public MustInherit Class PhoneTest
     Implements IDisposable
@@ -16,7 +16,10 @@ Public MustInherit Class PhoneTest
     Protected ReadOnly Captions As New List(Of String)
 
     Protected Sub New()
-        If Directory.Exists(WindowsDir) Then CopyTree(WindowsDir, savedWindows)
+        If Directory.Exists(WindowsDir) Then
+            CopyTree(WindowsDir, savedWindows)
+            Directory.Delete(WindowsDir, True)
+        End If
         CleanRegistry()
     End Sub
 
@@ -85,6 +88,20 @@ Public MustInherit Class PhoneTest
             Console.SetOut(stdout)
         End Try
         Return output.ToString()
+    End Function
+
+    ''' <summary>
+    ''' Mimic Deployment with flash.dll registered, as a user readies the FIX tab: the patch boxes
+    ''' follow the registered library.
+    ''' </summary>
+    Protected Function StartFixTab() As fixOperaFlash.mForm
+        PutFile("\Windows\Macromedia\flash.dll", "")
+        Dim f = StartForm()
+        f.miMimicDeployment.PerformClick()
+        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf("\Windows\Macromedia\flash.dll")
+        f.btnRegDLL.PerformClick()
+        f.tabCtrl.SelectedIndex = 1
+        Return f
     End Function
 
     ''' <summary>Queues the buttons that the next modal dialogs are answered with.</summary>
