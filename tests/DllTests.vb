@@ -1,9 +1,6 @@
 Public Class DllTests
     Inherits PhoneTest
 
-    Private Const FlashDll As String = "\Windows\Macromedia\flash.dll"
-    Private Const IEActiveXDll As String = "\Windows\IEActiveX.dll"
-
     Private Function StartWithLibraries() As fixOperaFlash.mForm
         PutFile(FlashDll, "")
         PutFile(IEActiveXDll, "")
@@ -15,13 +12,11 @@ Public Class DllTests
     <Fact>
     Public Sub RegisterShowsEachLibraryInTurn()
         Dim f = StartWithLibraries()
-        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf(FlashDll)
-        f.btnRegDLL.PerformClick()
+        Register(f, FlashDll)
         Assert.Equal(FlashDll, f.lblCurrDLL.Text)
         Assert.Equal("7.0.70.0", f.lblDLLVersion.Text)
 
-        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf(IEActiveXDll)
-        f.btnRegDLL.PerformClick()
+        Register(f, IEActiveXDll)
         Assert.Equal(IEActiveXDll, f.lblCurrDLL.Text)
         Assert.Equal("unknown", f.lblDLLVersion.Text)
         Assert.False(f.btnRegDLL.Enabled)
@@ -30,8 +25,7 @@ Public Class DllTests
     <Fact>
     Public Sub UnregisterEmptiesTheLibraryAndResetsTheCombo()
         Dim f = StartWithLibraries()
-        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf(FlashDll)
-        f.btnRegDLL.PerformClick()
+        Register(f, FlashDll)
         f.btnUnRegDLL.PerformClick()
         Assert.Equal("", f.lblCurrDLL.Text)
         Assert.Equal(0, f.currDLL.SelectedIndex)

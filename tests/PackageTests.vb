@@ -1,9 +1,6 @@
 Public Class PackageTests
     Inherits PhoneTest
 
-    Private Const FlashDll As String = "\Windows\Macromedia\flash.dll"
-    Private Const IEActiveXDll As String = "\Windows\IEActiveX.dll"
-
     Private Function StartDeployed() As fixOperaFlash.mForm
         Dim f = StartForm()
         f.btnDeploy.PerformClick()

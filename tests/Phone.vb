@@ -5,6 +5,8 @@
 Public MustInherit Class PhoneTest
     Implements IDisposable
 
+    Protected Const FlashDll As String = "\Windows\Macromedia\flash.dll"
+    Protected Const IEActiveXDll As String = "\Windows\IEActiveX.dll"
     Private Shared ReadOnly WindowsDir As String = "/Windows"
     Private ReadOnly savedWindows As String = Path.Combine(Path.GetTempPath(), "phone-" & Guid.NewGuid().ToString("N"))
 
@@ -95,14 +97,19 @@ Public MustInherit Class PhoneTest
     ''' follow the registered library.
     ''' </summary>
     Protected Function StartFixTab() As fixOperaFlash.mForm
-        PutFile("\Windows\Macromedia\flash.dll", "")
+        PutFile(FlashDll, "")
         Dim f = StartForm()
         f.miMimicDeployment.PerformClick()
-        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf("\Windows\Macromedia\flash.dll")
-        f.btnRegDLL.PerformClick()
+        Register(f, FlashDll)
         f.tabCtrl.SelectedIndex = 1
         Return f
     End Function
+
+    ''' <summary>Picks a library on the DLL tab and clicks Register.</summary>
+    Protected Shared Sub Register(ByVal f As fixOperaFlash.mForm, ByVal library As String)
+        f.currDLL.SelectedIndex = f.currDLL.Items.IndexOf(library)
+        f.btnRegDLL.PerformClick()
+    End Sub
 
     ''' <summary>Queues the buttons that the next modal dialogs are answered with.</summary>
     Protected Sub Answer(ByVal ParamArray buttons As String())

@@ -4,8 +4,6 @@ Public Class RulesTests
     Inherits PhoneTest
 
     Private Const Ini As String = "\Windows\rules.ini"
-    Private Const FlashDll As String = "\Windows\Macromedia\flash.dll"
-    Private Const IEActiveXDll As String = "\Windows\IEActiveX.dll"
 
     <Fact>
     Public Sub GetINIValueTakesTheLastMatchOfItsSectionAndSkipsComments()
