@@ -22,8 +22,8 @@ Module mINI
                         mSection = mLine
                     End If
                     ' IndexOf > 0 needs a name before "=". A ";key=" line never matches because
-                    ' its name keeps the ";". Unlike CheckAndCreateINIKey, a blank line does not
-                    ' end the section here.
+                    ' its name keeps the ";". As in CheckAndCreateINIKey, a blank line does not
+                    ' end the section.
                     If mSection = pSection And mLine <> mSection And mLine.IndexOf("="c) > 0 Then
                         If Split(mLine, "=")(0) = pKey Then
                             mValue = Split(mLine, "=", 2)(1)
@@ -53,9 +53,9 @@ Module mINI
 
     Friend Function GetSpecificINIValue(ByVal pKey As String) As String
         ' The section is the selected device name, and the value's <version> and <language> tokens
-        ' are filled from the form, with the language lowercased.
+        ' are filled from the form, with the language lowercased. A key the device lacks gives Nothing.
         Dim mSection As String = "[" + mForm.UAProfDevice.SelectedItem + "]"
-        Return GetINIValue(mSection, pKey, "\Windows\fixOperaFlash.ini").Replace("<version>", mForm.OperaVersion.Text).Replace("<language>", mForm.UALanguage.Text.ToLower)
+        Return GetINIValue(mSection, pKey, "\Windows\fixOperaFlash.ini")?.Replace("<version>", mForm.OperaVersion.Text).Replace("<language>", mForm.UALanguage.Text.ToLower)
     End Function
 
     Friend Function SetINIValue(ByVal pSection As String, _
@@ -114,11 +114,11 @@ Module mINI
                 sw.WriteLine(vbCrLf)
                 sw.WriteLine(pSection)
                 sw.Close()
+                Msg("#Add: " + pSection)
+                mFound = True
             Catch ex As Exception
                 Msg("#Se2:" + ex.Message)
             End Try
-            Msg("#Add: " + pSection)
-            mFound = True
         End If
 
         Return mFound
@@ -162,10 +162,10 @@ Module mINI
             Msg("#Key: " + ex.Message)
         End Try
 
-        ' Comments out every "key=" occurrence in the file, in any section.
-        If mIniText.IndexOf(pKey + "=") > 0 Then
+        ' Comments out every line that starts with "key=", in any section.
+        If mIniText.IndexOf(vbCrLf + pKey + "=") > 0 Then
             Try
-                mIniText = mIniText.Replace(pKey + "=", ";" + pKey + "=")
+                mIniText = mIniText.Replace(vbCrLf + pKey + "=", vbCrLf + ";" + pKey + "=")
                 System.IO.File.Delete(pFile)
                 Dim sw As IO.StreamWriter = System.IO.File.CreateText(pFile)
                 sw.Write(mIniText)
@@ -195,7 +195,7 @@ Module mINI
         Dim mSection As String = Nothing
         Dim mLine As String = Nothing
 
-        ' Lines split on CRLF. Here a blank line ends the current section.
+        ' Lines split on CRLF. A section runs to the next header.
         Dim mLines As String() = Split(mIniText, vbCrLf)
         Dim mName As String = Nothing
         Dim mValue As String = Nothing
@@ -217,8 +217,6 @@ Module mINI
                         End If
                     End If
                 End If
-            Else
-                mSection = Nothing
             End If
         Next
 
@@ -229,8 +227,9 @@ Module mINI
             mIniText = mIniText.Insert(mPos, vbCrLf + pKey + "=" + pValue)
             Msg("#Add: " + pKey + "=" + pValue)
         Else
-            ' Replaces every "name=oldvalue" occurrence in the file.
-            mIniText = mIniText.Replace(mName + "=" + mValue, pKey + "=" + pValue)
+            ' Replaces the key's first line after the section header, as found above.
+            Dim mPos As Integer = mIniText.IndexOf(vbCrLf + mName + "=", mIniText.IndexOf(pSection)) + vbCrLf.Length
+            mIniText = mIniText.Remove(mPos, (mName + "=" + mValue).Length).Insert(mPos, pKey + "=" + pValue)
             Msg("#Old: " + mName + "=" + mValue)
             Msg("#New: " + pKey + "=" + pValue)
         End If

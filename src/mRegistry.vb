@@ -273,9 +273,8 @@ Module mRegistry
 
             tINI = GetINIValue("[User Prefs]", "Custom User-Agent", tFile)
             tMP = GetCustomUA()
-            ' The custom user agent is rewritten whenever both the ini value and a current value
-            ' exist, even if they are equal.
-            If (tMP IsNot Nothing) And (tINI IsNot Nothing) Then
+            ' As for the UAProf URL below, the custom user agent is written only when none is set.
+            If (tMP Is Nothing) And (tINI IsNot Nothing) Then
                 SetCustomUA(tINI) : Msg("#Reg: Custom User-Agent=" & tINI)
             End If
 
@@ -594,12 +593,12 @@ Module mRegistry
             Dim tSection As String
             ' Brackets are stripped so "[User Prefs]" maps to the key "User Prefs".
             tSection = (Replace(pSection, "[", "")).Replace("]", "")
-            ' This removes a subkey named pKey under Software\Opera\Prefs\<section>, not a value.
-            ' The log line is reached only if the delete succeeds; a missing key or one with
-            ' children is silently ignored.
-            Microsoft.Win32.Registry.LocalMachine.DeleteSubKey(Replace("HKEY_LOCAL_MACHINE\Software\Opera\Prefs\", _
+            ' This removes the value pKey that SetPrefsValue writes under Software\Opera\Prefs\<section>.
+            ' The log line is reached only if the delete succeeds; a missing section or value is
+            ' silently ignored.
+            Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Replace("HKEY_LOCAL_MACHINE\Software\Opera\Prefs\", _
                                                                    "HKEY_LOCAL_MACHINE\", "") _
-                                                                   & tSection & "\" & pKey)
+                                                                   & tSection, True).DeleteValue(pKey)
 
             Msg("#Off: " & pKey)
         Catch

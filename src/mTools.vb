@@ -217,8 +217,9 @@ Module mTools
 
         Catch ex As Exception
 
+            ' The default "9.50" is a version already and is not split.
             currVersion = GetPrefsValue("[Install]", "Preference URL", "9.50")
-            currVersion = (currVersion).Split("="c)(2)
+            If currVersion.Contains("=") Then currVersion = (currVersion).Split("="c)(2)
 
             If mForm.OperaVersion.Items.Contains(currVersion) Then
                 mForm.OperaVersion.Text = currVersion
@@ -508,7 +509,7 @@ Module mTools
                     mForm.UAProfDevice.Text = regProfilOption
                     retVal = GetSpecificINIValue("UAProf URL")
 
-                    If retVal.ToLower = UAProfURL.ToLower Then
+                    If retVal?.ToLower = UAProfURL.ToLower Then
                         Exit Sub
                     End If
                 End If
@@ -952,11 +953,17 @@ Module mTools
                 ' written. The loop ends when Read returns 0 at the end of the stream.
                 Dim buf(32768) As Byte
                 Dim size As Int32
-                Do
-                    size = file_x.Read(buf, 0, buf.Length)
-                    If size > 0 Then fs.Write(buf, 0, size)
-                Loop Until size <= 0
-                fs.Close()
+                Try
+                    Do
+                        size = file_x.Read(buf, 0, buf.Length)
+                        If size > 0 Then fs.Write(buf, 0, size)
+                    Loop Until size <= 0
+                Catch ex As Exception
+                    DeployOutput(ex.Message, False)
+                    Return False
+                Finally
+                    fs.Close()
+                End Try
 
                 DeployOutput("Package extracted", False)
                 Return True

@@ -17,6 +17,12 @@ Public Class FixTests
         f.OperaRoot.Text = "\Windows\Nowhere"
         Assert.Equal(Drawing.Color.Red, f.OperaRoot.BackColor)
         Assert.False(f.btnFix.Enabled)
+
+        PutFile("\Windows\Unversioned\opera.ini", "[User Prefs]" & vbCrLf)
+        PutFile("\Windows\Unversioned\axobjects.ini", "[Shockwave Flash]" & vbCrLf)
+        f.OperaRoot.Text = "\Windows\Unversioned"
+        Assert.Equal(Drawing.Color.LightGreen, f.OperaRoot.BackColor)
+        Assert.Equal("9.50", f.OperaVersion.Text)
     End Sub
 
     <Fact>

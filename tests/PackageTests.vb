@@ -83,6 +83,14 @@ Public Class PackageTests
         Assert.Contains("UAProf URL=http://uaprof.example/htc/touch-hd/opera-9.70-de.xml", opera)
         Assert.Contains("Custom User-Agent=HTC_Touch_HD Opera/9.70 (Windows NT 5.1; U; de)", opera)
         Assert.True(File.Exists("\Windows\Opera9\plugins\NPFL3ppc.dll"))
+
+        File.AppendAllText("\Windows\fixOperaFlash.ini", vbCrLf & "[No UA]" & vbCrLf & "UAProf URL=http://uaprof.example/no-ua.xml" & vbCrLf)
+        f.UAProfDevice.Items.Add("No UA")
+        f.tabCtrl.SelectedIndex = 1
+        f.UAProfDevice.SelectedIndex = f.UAProfDevice.Items.IndexOf("No UA")
+        Answer("Yes", "Cancel")
+        f.btnFix.PerformClick()
+        Assert.Contains("UAProf URL=http://uaprof.example/no-ua.xml", File.ReadAllText("\Windows\Opera9\opera.ini"))
         Assert.Equal(0, Unanswered)
     End Sub
 

@@ -25,9 +25,9 @@ Public Class RulesTests
 
     <Fact>
     Public Sub DisableAndEnableINIKeyCommentItInAndOut()
-        PutFile(Ini, "[A]" & vbCrLf & "key=1" & vbCrLf)
+        PutFile(Ini, "[A]" & vbCrLf & ";key=0" & vbCrLf & "key=1" & vbCrLf & "mykey=2" & vbCrLf)
         mINI.DisableINIKey("key", Ini)
-        Assert.Equal("[A]" & vbCrLf & ";key=1" & vbCrLf, File.ReadAllText(Ini))
+        Assert.Equal("[A]" & vbCrLf & ";key=0" & vbCrLf & ";key=1" & vbCrLf & "mykey=2" & vbCrLf, File.ReadAllText(Ini))
         Assert.Null(mINI.GetINIValue("[A]", "key", Ini))
         mINI.EnableINIKey("key", Ini)
         Assert.Equal("1", mINI.GetINIValue("[A]", "key", Ini))
@@ -35,10 +35,11 @@ Public Class RulesTests
 
     <Fact>
     Public Sub CheckAndCreateINIKeyReplacesAValueAndLeavesACommentedKey()
-        PutFile(Ini, "[A]" & vbCrLf & "k=1" & vbCrLf & ";c=1" & vbCrLf)
+        Dim other As String = vbCrLf & "[B]" & vbCrLf & "k=1" & vbCrLf & "kk=1" & vbCrLf
+        PutFile(Ini, "[A]" & vbCrLf & "k=1" & vbCrLf & ";c=1" & vbCrLf & other)
         Assert.True(mINI.CheckAndCreateINIKey("[A]", "k", "2", Ini))
         Assert.True(mINI.CheckAndCreateINIKey("[A]", "c", "2", Ini))
-        Assert.Equal("[A]" & vbCrLf & "k=2" & vbCrLf & ";c=1" & vbCrLf, File.ReadAllText(Ini))
+        Assert.Equal("[A]" & vbCrLf & "k=2" & vbCrLf & ";c=1" & vbCrLf & other, File.ReadAllText(Ini))
     End Sub
 
     <Fact>
@@ -47,9 +48,9 @@ Public Class RulesTests
         Assert.Equal(5, mRegistry.GetPrefsValue("[User Prefs]", "Maximum Allowed Tabs"))
         Assert.Contains("#New: Maximum Allowed Tabs=5", fixOperaFlash.My.MyProject.Forms.mForm.LogWindow.Text)
 
-        Registry.LocalMachine.CreateSubKey("Software\Opera\Prefs\User Prefs\Turbo Mode").Close()
+        mRegistry.SetPrefsValue("[User Prefs]", "Turbo Mode", 1, RegistryValueKind.DWord)
         mRegistry.DeletePrefsKey("[User Prefs]", "Turbo Mode")
-        Assert.Null(Registry.LocalMachine.OpenSubKey("Software\Opera\Prefs\User Prefs\Turbo Mode"))
+        Assert.Null(mRegistry.GetPrefsValue("[User Prefs]", "Turbo Mode"))
         Assert.Equal(5, mRegistry.GetPrefsValue("[User Prefs]", "Maximum Allowed Tabs"))
     End Sub
 
