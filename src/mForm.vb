@@ -41,13 +41,13 @@ Public Class mForm
     Private Sub btnRegDLL_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRegDLL.Click
         ' Only these two exact paths register anything. Any other text in the combo registers
         ' nothing, but the labels below still refresh.
-        If currDLL.Text = "\Windows\Macromedia\flash.dll" Then
+        If currDLL.Text = _dll_flash Then
             Try
                 flash.DllRegisterServer()
             Catch ex As Exception
                 Msg(ex.Message)
             End Try
-        ElseIf currDLL.Text = "\Windows\IEActiveX.dll" Then
+        ElseIf currDLL.Text = _dll_IEActiveX Then
             Try
                 IEActiveX.DllRegisterServer()
             Catch ex As Exception
@@ -110,7 +110,7 @@ Public Class mForm
     Public Sub RebuildForm()
         Select Case GetPackageVersion()
 
-            Case "not installed", "1.3.2.0"
+            Case "not installed", _cab_FlashLib_version
                 If DLLsAreDeployed() = False Then
                     miPrintInfo.Enabled = False  ' Disable miPrintInfo item
                     miViewINI.Enabled = False  ' Disable miViewINI item
@@ -200,50 +200,50 @@ Public Class mForm
     Private Sub miOpera_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOpera.Click
         ' Every viewer builds its path from the OperaRoot combo text, which the user can edit. A
         ' wrong folder opens the wrong file or none.
-        ShowINIContent(CombinePath(OperaRoot.Text, "opera.ini"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _ini_opera))
     End Sub
 
     Private Sub miOpera1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOpera1.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "opera1.ini"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _ini_opera1))
     End Sub
 
     Private Sub miAxobjects_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miAxobjects.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "axobjects.ini"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _ini_axobjects))
     End Sub
 
     Private Sub miInput_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miInput.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "input.ini"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _ini_input))
     End Sub
 
     Private Sub miOverride_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOverride.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "override.ini"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _ini_override))
     End Sub
 
     Private Sub miOverrideDownloaded_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miOverrideDownloaded.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "override_downloaded.ini"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _ini_override_downloaded))
     End Sub
 
     Private Sub miXmlentities_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miXmlentities.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "xmlentities.ini"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _ini_xmlentities))
     End Sub
 
     Private Sub miAxobjectsB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miAxobjectsB.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "axobjects.bup"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _bup_axobjects))
     End Sub
 
     Private Sub miOperaB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOperaB.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "opera.bup"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _bup_opera))
     End Sub
 
     Private Sub miOpera1B_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOpera1B.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "opera1.bup"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _bup_opera1))
     End Sub
 
     Private Sub miErrors_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miErrors.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "errors.log"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _log_errors))
     End Sub
     Private Sub miFixOperaFlash_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miFixOperaFlash.Click
-        ShowINIContent(CombinePath(OperaRoot.Text, "fixOperaFlash.log"))
+        ShowINIContent(CombinePath(OperaRoot.Text, _log_patch))
     End Sub
     Private Sub patchOpera_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles patchOpera.Click
         RebuildCheckBoxes()
@@ -277,7 +277,7 @@ Public Class mForm
     End Sub
 
     Private Sub miExtract_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miExtract.Click
-        If Extract("FlashLib.cab", "\Windows\FlashLib.cab") Then
+        If Extract("FlashLib.cab", _cab_FlashLib) Then
             MsgBox("Successfully extracted", vbInformation, "Advanced")
         Else
             MsgBox("Extraction failed", vbInformation, "Advanced")

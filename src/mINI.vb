@@ -48,14 +48,14 @@ Module mINI
     End Function
 
     Friend Function GetSettingsINIValue(ByVal pKey As String) As String
-        Return GetINIValue("[Settings]", pKey, "\Windows\fixOperaFlash.ini")
+        Return GetINIValue("[Settings]", pKey, _ini_fixOperaFlash)
     End Function
 
     Friend Function GetSpecificINIValue(ByVal pKey As String) As String
         ' The section is the selected device name, and the value's <version> and <language> tokens
         ' are filled from the form, with the language lowercased. A key the device lacks gives Nothing.
         Dim mSection As String = "[" + mForm.UAProfDevice.SelectedItem + "]"
-        Return GetINIValue(mSection, pKey, "\Windows\fixOperaFlash.ini")?.Replace("<version>", mForm.OperaVersion.Text).Replace("<language>", mForm.UALanguage.Text.ToLower)
+        Return GetINIValue(mSection, pKey, _ini_fixOperaFlash)?.Replace("<version>", mForm.OperaVersion.Text).Replace("<language>", mForm.UALanguage.Text.ToLower)
     End Function
 
     Friend Function SetINIValue(ByVal pSection As String, _

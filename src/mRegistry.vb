@@ -150,7 +150,7 @@ Module mRegistry
     Public Sub SetGSensor()
         ' This path must match the one fixRegistryKeys compares against.
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\HTC\HTCSENSOR\GSensor\ModuleName", _
-                                             "Opera", "\Windows\OperaL.exe", _
+                                             "Opera", _shortcut_OperaL, _
                                              Microsoft.Win32.RegistryValueKind.String)
     End Sub
 
@@ -202,7 +202,7 @@ Module mRegistry
         ' GetZoomSlider checks only this FullPath value.
         Registry.SetValue("HKEY_LOCAL_MACHINE\Software\HTC\SmartTouch\Opera Browser", _
                           "FullPath", _
-                          "\Windows\Opera9.exe", _
+                          _shortcut_Opera9, _
                           Microsoft.Win32.RegistryValueKind.String)
 
         Registry.SetValue("HKEY_LOCAL_MACHINE\Software\HTC\SmartTouch\Opera Browser", _
@@ -236,10 +236,10 @@ Module mRegistry
         Msg("[FIXES]")
 
         '--------------------- Get ini file
-        tFile = CombinePath(My.Forms.mForm.OperaRoot.Text, "opera.ini")
+        tFile = CombinePath(My.Forms.mForm.OperaRoot.Text, _ini_opera)
 
         '--------------------- Try to get custom profile
-        If (GetGSensor() <> "\Windows\OperaL.exe") Then
+        If (GetGSensor() <> _shortcut_OperaL) Then
             ' The compared path must stay equal to the one SetGSensor writes, or the value is
             ' rewritten and logged on every run. A missing value reads as Nothing, which VB treats
             ' as unequal here, so it gets written.
@@ -248,7 +248,7 @@ Module mRegistry
         End If
 
         '--------------------- Registry entries
-        If (GetZoomSlider() <> "\Windows\Opera9.exe") Then
+        If (GetZoomSlider() <> _shortcut_Opera9) Then
             ' Only FullPath is compared, so WheelCount is restored only when FullPath also
             ' differs.
             SetZoomSlider()
@@ -415,7 +415,7 @@ Module mRegistry
                               Microsoft.Win32.RegistryValueKind.String)
 
             Registry.SetValue("HKEY_LOCAL_MACHINE\Software\Microsoft\Shell\Rai\:DEFBROWSER", _
-                              "1", "\Windows\OperaL.exe", _
+                              "1", _shortcut_OperaL, _
                               Microsoft.Win32.RegistryValueKind.String)
 
             Registry.SetValue("HKEY_CURRENT_USER\Software\HTC\Manila", _
@@ -557,9 +557,9 @@ Module mRegistry
         tReturn = Nothing
 
         ' The comparison is exact and case sensitive. Any other path returns Nothing.
-        If My.Forms.mForm.currDLL.Text = "\Windows\Macromedia\flash.dll" Then
+        If My.Forms.mForm.currDLL.Text = _dll_flash Then
             tReturn = "7.0.70.0"
-        ElseIf My.Forms.mForm.currDLL.Text = "\Windows\IEActiveX.dll" Then
+        ElseIf My.Forms.mForm.currDLL.Text = _dll_IEActiveX Then
             Try
                 Dim tMP As String
                 tMP = Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\OEM\MASD", _
@@ -596,7 +596,7 @@ Module mRegistry
             ' This removes the value pKey that SetPrefsValue writes under Software\Opera\Prefs\<section>.
             ' The log line is reached only if the delete succeeds; a missing section or value is
             ' silently ignored.
-            Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Replace("HKEY_LOCAL_MACHINE\Software\Opera\Prefs\", _
+            Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Replace(_reg_prefs, _
                                                                    "HKEY_LOCAL_MACHINE\", "") _
                                                                    & tSection, True).DeleteValue(pKey)
 
@@ -627,7 +627,7 @@ Module mRegistry
                 Dim tSection As String
                 tSection = (Replace(pSection, "[", "")).Replace("]", "")
 
-                Registry.SetValue("HKEY_LOCAL_MACHINE\Software\Opera\Prefs\" & tSection, pKey, pValue, pType)
+                Registry.SetValue(_reg_prefs & tSection, pKey, pValue, pType)
                 ' tValue.ToString throws when the old value was missing, so the log falls back to
                 ' an empty old value.
                 Try
@@ -662,7 +662,7 @@ Module mRegistry
         Try
             ' A missing value returns pDefault, but a missing section key makes GetValue return
             ' Nothing, not pDefault.
-            GetPrefsValue = Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Opera\Prefs\" & tSection, pKey, pDefault)
+            GetPrefsValue = Registry.GetValue(_reg_prefs & tSection, pKey, pDefault)
         Catch
             GetPrefsValue = pDefault
         End Try

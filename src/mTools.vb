@@ -13,8 +13,7 @@ Module mTools
     ' Library path and version
     Public Const _cab_FlashLib_version As String = "1.3.2.0"
     ''' <summary>
-    ''' Extract writes the embedded package here, and Deploy passes the same path to wceload as a
-    ''' literal. Change both together.
+    ''' Extract writes the embedded package here, and Deploy passes the same path to wceload.
     ''' </summary>
     Public Const _cab_FlashLib As String = "\Windows\FlashLib.cab" 'The location where the FlashLib library package is deployed
     Public Const _dll_flash As String = "\Windows\Macromedia\flash.dll"
@@ -987,9 +986,8 @@ Module mTools
             switch = "/delete 0 "
         End If
 
-        ' This must name the file Extract wrote to (_cab_FlashLib). It is quoted so wceload reads
-        ' it as one argument.
-        switch &= """\Windows\FlashLib.cab"""
+        ' The file Extract wrote to, quoted so wceload reads it as one argument.
+        switch &= """" & _cab_FlashLib & """"
 
         If mForm.silentDeploy.Checked Then
             switch &= " /silent"
