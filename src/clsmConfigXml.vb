@@ -1,5 +1,3 @@
-Imports System.Runtime.InteropServices
-
 Friend Module mConfigLib
 Public Class ConfigWrapper
 
@@ -19,7 +17,6 @@ Public Class ConfigWrapper
         Dim ptr As IntPtr
 
         hResult = Library.aygshell.DMProcessConfigXML(xml, flag, ptr)
-        Dim result As String = Marshal.PtrToStringUni(ptr)
         Library.coredll.free(ptr)
         ' Returns the HRESULT as a decimal string, not the XML written to ptr; "0" means success.
         Return hResult.ToString

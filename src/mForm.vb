@@ -1,6 +1,3 @@
-Imports Library
-Imports mConfigLib
-
 ''' <summary>
 ''' Main form with DLL, FIX, LOG and ABOUT tabs. The tab control stays hidden and the Deploy button
 ''' shows until the Flash libraries are deployed.

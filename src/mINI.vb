@@ -90,7 +90,6 @@ Module mINI
 
         Dim mFound As Boolean = False
         Dim mLine As String = Nothing
-        Dim mSection As String = Nothing
 
         Try
             Dim sr As IO.StreamReader = System.IO.File.OpenText(pFile)

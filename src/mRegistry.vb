@@ -388,7 +388,7 @@ Module mRegistry
                               Microsoft.Win32.RegistryValueKind.DWord)
         End If
         ' The menu item shows the state read back from the registry rather than the requested one.
-        My.Forms.mForm.miPushInternet.Checked = fixOperaFlash.mRegistry.GetPushInternetState
+        My.Forms.mForm.miPushInternet.Checked = GetPushInternetState()
     End Sub
 
 
@@ -442,7 +442,7 @@ Module mRegistry
                               Microsoft.Win32.RegistryValueKind.DWord)
         End If
         ' The check mark reflects the value actually stored.
-        My.Forms.mForm.miDefautBrowser.Checked = fixOperaFlash.mRegistry.GetOperaIsDefaultBrowser
+        My.Forms.mForm.miDefautBrowser.Checked = GetOperaIsDefaultBrowser()
     End Sub
 
     '#####################################################################

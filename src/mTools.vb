@@ -218,7 +218,7 @@ Module mTools
 
             ' The default "9.50" is a version already and is not split.
             currVersion = GetPrefsValue("[Install]", "Preference URL", "9.50")
-            If currVersion.Contains("=") Then currVersion = (currVersion).Split("="c)(2)
+            If currVersion.Contains("=") Then currVersion = currVersion.Split("="c)(2)
 
             If mForm.OperaVersion.Items.Contains(currVersion) Then
                 mForm.OperaVersion.Text = currVersion
@@ -534,7 +534,7 @@ Module mTools
             If bom(0) = &HEF And bom(1) = &HBB And bom(2) = &HBF Or _
                 (bom(0) = &HFF And bom(1) = &HFE) Or _
                 (bom(0) = &HFE And bom(1) = &HFF) Or _
-                (bom(0) = CByte(0) And bom(1) = CByte(0) And _
+                (bom(0) = 0 And bom(1) = 0 And _
                  bom(2) = &HFE And bom(3) = &HFF) Then
 
                 encRet = Text.Encoding.UTF8
