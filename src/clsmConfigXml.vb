@@ -25,9 +25,9 @@ Public Class ConfigWrapper
 
     ' Soft resets the unit
     Public Shared Sub ResetUnit()
-        Dim im As Integer = 0
+        Dim bytesReturned As Integer = 0
         ' The reboot request takes no input or output buffers.
-        Library.coredll.KernelIoControl(IOCTL_HAL_REBOOT, IntPtr.Zero, 0, Nothing, 0, im)
+        Library.coredll.KernelIoControl(IOCTL_HAL_REBOOT, IntPtr.Zero, 0, Nothing, 0, bytesReturned)
 
     End Sub
 

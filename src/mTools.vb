@@ -697,8 +697,8 @@ Module mTools
 
                     If mForm.miDebug.Checked Then
                         ' Set errors logging path
-                        Dim LogPatch As String = CombinePath(mForm.OperaRoot.Text, _log_errors)
-                        SetINIValue("[User Prefs]", "Console Error Log", LogPatch, currFile)
+                        Dim LogPath As String = CombinePath(mForm.OperaRoot.Text, _log_errors)
+                        SetINIValue("[User Prefs]", "Console Error Log", LogPath, currFile)
                         SetINIValue("[User Prefs]", "Console Error Log Enabled", "1", currFile)
                         SetINIValue("[User Prefs]", "Console Error Log Filter", "", currFile)
                         SetINIValue("[User Prefs]", "Max Console Messages", "256", currFile)
@@ -730,7 +730,7 @@ Module mTools
                 End If
 
                 ' Backup and replace "opera1.ini" file so it can be compatible with the main "opera.ini"
-                Dim _temp As String = currFile
+                Dim patchedINI As String = currFile
                 ' opera1.ini becomes a copy of the just-patched opera.ini. UnlockFile returns
                 ' False for a missing opera1.ini and ReplaceFile acts only when both files exist,
                 ' so none is created where there was none.
@@ -741,7 +741,7 @@ Module mTools
                     CreateBackUpFile(currFile, currBUP)
                     Msg("#Pch: " & currFile)
                     Msg("#Old: " & GetFileEncoding(currFile).ToString)
-                    ReplaceFile(_temp, currFile)
+                    ReplaceFile(patchedINI, currFile)
                     Msg("#New: " & GetFileEncoding(currFile).ToString)
                     Msg("#Pch: done" & _new_line)
                 Else
@@ -839,10 +839,10 @@ Module mTools
 
                 If mForm.miDebug.Checked Then
                     ' Set errors logging path
-                    Dim LogPatch As String = CombinePath(mForm.OperaRoot.Text, _log_errors)
+                    Dim LogPath As String = CombinePath(mForm.OperaRoot.Text, _log_errors)
                     SetPrefsValue("[User Prefs]", _
                                   "Console Error Log", _
-                                  LogPatch, _
+                                  LogPath, _
                                   RegistryValueKind.String)
                     SetPrefsValue("[User Prefs]", _
                                   "Console Error Log Enabled", _
@@ -924,8 +924,8 @@ Module mTools
         Dim deployPath As String = Path.GetDirectoryName(destination)
 
         ' A missing embedded resource is reported to the user as "CRC error".
-        Dim file_x As IO.Stream = GetResourceStream(resourse)
-        If Not IsNothing(file_x) Then
+        Dim resourceStream As IO.Stream = GetResourceStream(resourse)
+        If Not IsNothing(resourceStream) Then
             ' Make the directory if it doesn't exist
             If Not Directory.Exists(deployPath) Then
                 Try
@@ -954,7 +954,7 @@ Module mTools
                 Dim size As Int32
                 Try
                     Do
-                        size = file_x.Read(buf, 0, buf.Length)
+                        size = resourceStream.Read(buf, 0, buf.Length)
                         If size > 0 Then fs.Write(buf, 0, size)
                     Loop Until size <= 0
                 Catch ex As Exception
